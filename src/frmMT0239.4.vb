@@ -280,6 +280,19 @@ Partial Public Class frmMT0239
 #End Region
 
 #Region "伝票日付"
+    ''' <summary>カレンダーを表示し、選択された日付を yyyy/MM/dd で日付ボックスへセットする</summary>
+    Private Sub subShowCalendar(ByVal ctl As Object)
+        Dim txtDate As NnsTextBox.NnsTextBox = DirectCast(ctl, NnsTextBox.NnsTextBox)
+        Dim dtmIn As Date
+
+        If Not Date.TryParse(txtDate.Text, dtmIn) Then dtmIn = Today
+        mFrmMCalender.mdtmInDate = dtmIn
+        mFrmMCalender.ShowDialog()
+        If mFrmMCalender.mblnOutFlag = True Then
+            txtDate.Text = Format(mFrmMCalender.mdtmOutDate, "yyyy/MM/dd")
+        End If
+    End Sub
+
     Private Sub txtSDate_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSDate.DoubleClick
         'カレンダーフォーム呼出し********
         Call subShowCalendar(sender)

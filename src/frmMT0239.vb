@@ -61,6 +61,7 @@ Partial Public Class frmMT0239
     Friend WithEvents txtDummy As System.Windows.Forms.TextBox
 
     '   定数定義
+    Private Const mcstrフリー_BTN As String = "明細設定"
 
 
     '   共通宣言
@@ -71,6 +72,9 @@ Partial Public Class frmMT0239
     Dim mIniCnnState As ConnectionState
 
     Private mudtReadKey As clsHACY.ClsHACY.Data_Key
+    '伝票検索・カレンダー
+    Private mobjDENP_Get As New frmDENP_GET.mFrmDENP_GET
+    Private mFrmMCalender As New frmMCalender.frmMCalender
     '２重発注チェック時用のフラグ
     Private mblnFlgMrsNG As Boolean
     'マウス座標(横)

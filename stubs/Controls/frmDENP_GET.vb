@@ -1,0 +1,129 @@
+' Stand-in for the slip search dialog frmDENP_GET.mFrmDENP_GET (lists order-slip headers of the given key and returns the picked key).
+Namespace frmDENP_GET
+
+    Public Class mFrmDENP_GET
+        Inherits Form
+
+        ' inputs
+        Public mcnnMate As System.Data.OracleClient.OracleConnection
+        Public gintInMode As Integer
+        Public gintInDenpNo As Integer
+        Public gintInIKaisya As Integer
+        Public gintIn区分 As Integer
+        Public gintIn処理日付 As Integer
+        Public gintIn伝票日付 As Integer
+        Public gintIn店舗 As Integer
+        Public gintIn伝票番号 As Integer
+        Public gintIn仕入先 As Integer
+        Public glngIn担当者 As Long
+        ' outputs
+        Public gblnOutFlag As Boolean
+        Public gintOut区分 As Integer
+        Public gintOut処理日付 As Integer
+        Public gintOut店舗 As Integer
+        Public gintOut伝票番号 As Integer
+        Public gintOut仕入先 As Integer
+
+        Public WithEvents dgvList As DataGridView
+        Public WithEvents btnOK As Button
+        Public WithEvents btnBack As Button
+
+        Public Sub New()
+            Text = "伝票検索"
+            StartPosition = FormStartPosition.CenterParent
+            MaximizeBox = False
+            MinimizeBox = False
+            KeyPreview = True
+            ClientSize = New Size(640, 420)
+            dgvList = MakeList(New String() {"区分", "処理日付", "店舗", "仕入先", "伝票番号", "数量", "原価金額"},
+                               New Integer() {50, 100, 60, 80, 100, 90, 120})
+            For i As Integer = 5 To 6
+                dgvList.Columns(i).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+            Next
+            Dim pnl As New Panel
+            pnl.Dock = DockStyle.Bottom
+            pnl.Height = 48
+            btnOK = MakeButton("btnOK", "選択", 400, 8)
+            btnBack = MakeButton("btnBack", "戻る", 520, 8)
+            pnl.Controls.Add(btnOK)
+            pnl.Controls.Add(btnBack)
+            Controls.Add(dgvList)
+            Controls.Add(pnl)
+            CancelButton = btnBack
+        End Sub
+
+        ' each ShowDialog of the reused instance starts afresh
+        Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
+            MyBase.OnVisibleChanged(e)
+            If Visible Then Prepare()
+        End Sub
+
+        Private Sub Prepare()
+            gblnOutFlag = False
+            gintOut区分 = 0
+            gintOut処理日付 = 0
+            gintOut店舗 = 0
+            gintOut伝票番号 = 0
+            gintOut仕入先 = 0
+            dgvList.Rows.Clear()
+            ActiveControl = dgvList
+            If mcnnMate Is Nothing Then Return
+            Dim sql As String = "SELECT KUBN, S_DATE, TENPO, SIIRE, DENP, KOSU, DKEI FROM HACYH" &
+                " WHERE KAISYA = :KAISYA AND KUBN = :KUBN AND TENPO = :TENPO AND SIIRE = :SIIRE"
+            Dim args As New List(Of Object) From {"KAISYA", gintInIKaisya, "KUBN", gintIn区分, "TENPO", gintIn店舗, "SIIRE", gintIn仕入先}
+            If gintIn処理日付 <> 0 Then
+                sql &= " AND S_DATE = :S_DATE"
+                args.AddRange(New Object() {"S_DATE", gintIn処理日付})
+            End If
+            sql &= " ORDER BY S_DATE, DENP"
+            Try
+                For Each dr As DataRow In Query(mcnnMate, sql, args.ToArray()).Rows
+                    dgvList.Rows.Add(CInt(dr("KUBN")), CInt(dr("S_DATE")), CInt(dr("TENPO")), CInt(dr("SIIRE")), CInt(dr("DENP")),
+                                     Num(dr("KOSU")), Num(dr("DKEI")))
+                Next
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            End Try
+        End Sub
+
+        Private Shared Function Num(ByVal v As Object) As String
+            If v Is Nothing OrElse IsDBNull(v) Then Return ""
+            Return CDec(v).ToString("#,##0.##")
+        End Function
+
+        Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
+            If keyData = Keys.Enter Then
+                Pick()
+                Return True
+            End If
+            Return MyBase.ProcessCmdKey(msg, keyData)
+        End Function
+
+        Private Sub dgvList_CellDoubleClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles dgvList.CellDoubleClick
+            If e.RowIndex >= 0 Then Pick()
+        End Sub
+
+        Private Sub btnOK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnOK.Click
+            Pick()
+        End Sub
+
+        Private Sub btnBack_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnBack.Click
+            gblnOutFlag = False
+            Close()
+        End Sub
+
+        Private Sub Pick()
+            If dgvList.CurrentRow Is Nothing Then Return
+            With dgvList.CurrentRow
+                gintOut区分 = CInt(.Cells(0).Value)
+                gintOut処理日付 = CInt(.Cells(1).Value)
+                gintOut店舗 = CInt(.Cells(2).Value)
+                gintOut仕入先 = CInt(.Cells(3).Value)
+                gintOut伝票番号 = CInt(.Cells(4).Value)
+            End With
+            gblnOutFlag = True
+            Close()
+        End Sub
+    End Class
+
+End Namespace
