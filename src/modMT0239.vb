@@ -145,7 +145,7 @@ Module modMT0239
     '戻値：True:OK  False:終了
     '------------------------------------------
     Public Function fncStartMain() As Boolean
-        gstrAPL_PATH = My.Application.Info.DirectoryPath
+        gstrAPL_PATH = AppDomain.CurrentDomain.BaseDirectory.TrimEnd(IO.Path.DirectorySeparatorChar)
         gstrPGMID = "MT0239"
 
         With gobjCommDB.Xml初期設定
