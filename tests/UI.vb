@@ -109,6 +109,42 @@ Public Module UI
                  End Sub)
     End Sub
 
+    ''' <summary>Picks the row of the next list dialog whose column intCol shows strValue, then OK.</summary>
+    Public Sub PickRow(ByVal intCol As Integer, ByVal strValue As String)
+        OnDialog(Sub(f As Form)
+                     Dim dlg As Object = f
+                     Dim dgv As DataGridView = dlg.dgvList
+                     For Each dgr As DataGridViewRow In dgv.Rows
+                         If CStr(dgr.Cells(intCol).Value) = strValue Then dgv.CurrentCell = dgr.Cells(0)
+                     Next
+                     dlg.btnOK.PerformClick()
+                 End Sub)
+    End Sub
+
+    ''' <summary>Closes the next dialog with its back button.</summary>
+    Public Sub CloseDialog()
+        OnDialog(Sub(f As Form)
+                     Dim dlg As Object = f
+                     dlg.btnBack.PerformClick()
+                 End Sub)
+    End Sub
+
+    ''' <summary>Types a password into the next password dialog and presses OK.</summary>
+    Public Sub TypePassword(ByVal strPass As String)
+        OnDialog(Sub(f As Form)
+                     Dim dlg As FrmPassWard.frmPassW = DirectCast(f, FrmPassWard.frmPassW)
+                     dlg.txtPass.Text = strPass
+                     dlg.btnOK.PerformClick()
+                 End Sub)
+    End Sub
+
+    ''' <summary>Moves the focus to ctl and types text into it; the next move validates it.</summary>
+    Public Sub TypeInto(ByVal ctl As Control, ByVal strText As String)
+        ctl.Focus()
+        Pump(20)
+        ctl.Text = strText
+    End Sub
+
     Private Sub mTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mTimer.Tick
         For Each f As Form In Application.OpenForms
             If f.Modal AndAlso f.Visible Then
