@@ -669,9 +669,9 @@ Partial Public Class frmMT0239
         Dim blnMoveNow As Boolean = False
         Dim rtn As Integer
 
-        ' Only a mouse move passes False. Keyboard and other moves check the cell as a committed
-        ' move.
-        If e.MoveStatus <> GrapeCity.Win.ElTabelle.MoveStatus.MouseMove Then
+        ' Only an arrow-key move passes True (bln矢印key). Enter, Tab and mouse moves pass False, so
+        ' a quantity entered on the last row adds a row.
+        If e.MoveStatus = GrapeCity.Win.ElTabelle.MoveStatus.ArrowKey Then
             blnMoveNow = True
         End If
 

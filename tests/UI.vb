@@ -153,7 +153,7 @@ Public Module UI
                 Else
                     ' nothing expected it: note it and close it so the test cannot hang
                     Messages.Add("UNEXPECTED: " & MessageText(f))
-                    f.DialogResult = DialogResult.Cancel
+                    f.Close()
                 End If
                 Exit For
             End If

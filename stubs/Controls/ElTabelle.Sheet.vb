@@ -218,6 +218,18 @@ Namespace GrapeCity.Win.ElTabelle
             MyBase.OnGotFocus(e)
             mSheet.Focus()
         End Sub
+
+        ' row headers show the MRow caption only (no current-row glyph over it)
+        Protected Overrides Sub OnCellPainting(ByVal e As DataGridViewCellPaintingEventArgs)
+            If e.ColumnIndex = -1 AndAlso e.RowIndex >= 0 AndAlso e.RowIndex < mSheet.RowList.Count Then
+                e.PaintBackground(e.CellBounds, False)
+                TextRenderer.DrawText(e.Graphics, mSheet.RowList(e.RowIndex).Caption, e.CellStyle.Font, e.CellBounds,
+                                      Color.Black, TextFormatFlags.VerticalCenter Or TextFormatFlags.HorizontalCenter)
+                e.Handled = True
+                Return
+            End If
+            MyBase.OnCellPainting(e)
+        End Sub
     End Class
 
     ''' <summary>
@@ -491,6 +503,8 @@ Namespace GrapeCity.Win.ElTabelle
 
         Friend Function TextAt(ByVal r As Integer, ByVal i As Integer) As String
             Dim v As Object = RowList(r).Values(i)
+            ' an empty number cell reads as 0
+            If KindAt(i) = CellKind.Number AndAlso (v Is Nothing OrElse v.ToString().Trim() = "") Then Return "0"
             If v Is Nothing Then Return ""
             Return v.ToString()
         End Function
@@ -782,7 +796,9 @@ Namespace GrapeCity.Win.ElTabelle
                 CommitEdit()
                 Return
             End If
-            MoveActive(MoveStatus.KeyMove, Function(o) Target(action, o))
+            Dim status As MoveStatus = MoveStatus.KeyMove
+            If action = MKeyAction.Up OrElse action = MKeyAction.Down OrElse action = MKeyAction.CellLeft OrElse action = MKeyAction.CellRight Then status = MoveStatus.ArrowKey
+            MoveActive(status, Function(o) Target(action, o))
         End Sub
 
         Private Sub NotifyClick()
@@ -821,7 +837,9 @@ Namespace GrapeCity.Win.ElTabelle
 #End Region
 
 #Region "keyboard"
+        ' with no rows the sheet keeps no keys, so Tab and the arrows move the focus on as usual
         Protected Overrides Function IsInputKey(ByVal keyData As Keys) As Boolean
+            If RowList.Count = 0 OrElse CellCount = 0 Then Return MyBase.IsInputKey(keyData)
             Select Case keyData And Keys.KeyCode
                 Case Keys.Enter, Keys.Tab, Keys.Up, Keys.Down, Keys.Left, Keys.Right, Keys.Escape, Keys.Home, Keys.End
                     Return True

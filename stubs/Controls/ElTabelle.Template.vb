@@ -42,6 +42,7 @@ Namespace GrapeCity.Win.ElTabelle
     Public Enum MoveStatus
         KeyMove = 0
         MouseMove = 1
+        ArrowKey = 2
     End Enum
 
     Public Class MCellNotifyEventArgs

@@ -47,6 +47,20 @@ Namespace cntFkeyPanel
             mcntFP_Init()
         End Sub
 
+        ' Focus() on the panel must take the form's focus (the control left is validated).
+        Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
+            MyBase.OnGotFocus(e)
+            Dim f As Form = FindForm()
+            If f IsNot Nothing AndAlso f.ActiveControl IsNot Me AndAlso Not ContainsFocusedChild() Then f.ActiveControl = Me
+        End Sub
+
+        Private Function ContainsFocusedChild() As Boolean
+            For Each c As Control In Controls
+                If c.Focused Then Return True
+            Next
+            Return False
+        End Function
+
         ''' <summary>Clears every key (disabled, no caption, default colours) and the message.</summary>
         Public Sub mcntFP_Init()
             For i As Integer = 0 To 24
