@@ -89,6 +89,36 @@ Public Class NewSlipTests
     End Sub
 
     <Fact>
+    Public Sub Hinban_HomeListsTheMatchesToPickOne_TypedHinbanFillsTheLine()
+        Dim frm As frmMT0239 = StartSlip()
+        Dim sheet As MultiRowSheet = frm.mrsMEISAI
+        Cells(sheet, Nothing, "1")
+        For Each c As Char In "PT-200"
+            CallProtected(sheet, "OnKeyPress", New KeyPressEventArgs(c))
+        Next
+        OnDialog(Sub(f As Form)
+                     Dim dlg As frmJanList = DirectCast(f, frmJanList)
+                     Assert.Equal(2, dlg.dgvJanList.Rows.Count)
+                     dlg.dgvJanList.CurrentCell = dlg.dgvJanList.Rows(1).Cells(0)
+                     dlg.btn選択確定.PerformClick()
+                 End Sub)
+        Press(sheet, Keys.Home)
+        Assert.Equal(4906789012318L, gudtMeisai(1).lngJAN)
+        Assert.Equal("パンツ 黒", sheet(0, "JAN_NM").Value)
+        Assert.Equal("KOSU", sheet.ActiveCellKey)
+
+        Cells(sheet, "1")
+        sheet.ActivePosition = New MPosition(1, 0, 0)
+        Cells(sheet, Nothing, "1", "BL-001")
+        Assert.Equal("ブラウス", gudtMeisai(2).strNAME)
+        Assert.Equal(2200D, gudtMeisai(2).decDKINS)
+        Assert.False(sheet(1, "BUMON").Enabled)
+        Assert.Equal("JAN_NM", sheet.ActiveCellKey)
+        Assert.Empty(Messages)
+        frm.Close()
+    End Sub
+
+    <Fact>
     Public Sub UnregisteredBrand_DeletedProduct_AndF12WithNoLine_AreRefused()
         Dim frm As frmMT0239 = StartSlip()
         Dim sheet As MultiRowSheet = frm.mrsMEISAI
