@@ -119,6 +119,39 @@ Public Class NewSlipTests
     End Sub
 
     <Fact>
+    Public Sub ProductSearch_MultiSelectOnLastRowAddsALineEach_CMButtonKeepsTwoComments()
+        Dim frm As frmMT0239 = StartSlip()
+        Dim sheet As MultiRowSheet = frm.mrsMEISAI
+        OnDialog(Sub(f As Form)
+                     Dim dlg As frmMT2_SYOHN_GET.mFrmMT2_SYOHN_GET = DirectCast(f, frmMT2_SYOHN_GET.mFrmMT2_SYOHN_GET)
+                     Assert.True(dlg.mblnMultiSelect)
+                     dlg.dgvList.ClearSelection()
+                     dlg.dgvList.Rows(0).Selected = True
+                     dlg.dgvList.Rows(1).Selected = True
+                     dlg.btnOK.PerformClick()
+                 End Sub)
+        Press(sheet, Keys.Home)
+        Assert.Equal(3, sheet.MaxMRows)
+        Assert.Equal("ブラウス", sheet(0, "JAN_NM").Value)
+        Assert.Equal("シャツ", sheet(1, "JAN_NM").Value)
+        Assert.Equal("*", sheet.RowHeaders(2, 0, 0).Caption)
+
+        sheet.ActiveCellKey = "CM"
+        OnDialog(Sub(f As Form)
+                     Dim dlg As frmCM = DirectCast(f, frmCM)
+                     Assert.Equal(2, dlg.lstCM.Items.Count)
+                     dlg.txtCM1.Text = "2"
+                     dlg.txtCM2.Text = "1"
+                     dlg.btnOK.PerformClick()
+                 End Sub)
+        Press(sheet, Keys.Space)
+        Assert.Equal(2, gudtMeisai(1).intCM1)
+        Assert.Equal(1, gudtMeisai(1).intCM2)
+        Assert.Empty(Messages)
+        frm.Close()
+    End Sub
+
+    <Fact>
     Public Sub UnregisteredBrand_DeletedProduct_AndF12WithNoLine_AreRefused()
         Dim frm As frmMT0239 = StartSlip()
         Dim sheet As MultiRowSheet = frm.mrsMEISAI

@@ -502,9 +502,14 @@ Namespace GrapeCity.Win.ElTabelle
         End Function
 
         Friend Function TextAt(ByVal r As Integer, ByVal i As Integer) As String
-            Dim v As Object = RowList(r).Values(i)
             ' an empty number cell reads as 0
-            If KindAt(i) = CellKind.Number AndAlso (v Is Nothing OrElse v.ToString().Trim() = "") Then Return "0"
+            If KindAt(i) = CellKind.Number AndAlso RawText(r, i).Trim() = "" Then Return "0"
+            Return RawText(r, i)
+        End Function
+
+        ' the text as stored (shown in the grid and extended by typing; empty stays empty)
+        Private Function RawText(ByVal r As Integer, ByVal i As Integer) As String
+            Dim v As Object = RowList(r).Values(i)
             If v Is Nothing Then Return ""
             Return v.ToString()
         End Function
@@ -562,21 +567,21 @@ Namespace GrapeCity.Win.ElTabelle
                 Case CellKind.Button
                     Return tc.Def.Caption
                 Case CellKind.Number
-                    If r = mActRow AndAlso i = mActIdx Then Return TextAt(r, i)
+                    If r = mActRow AndAlso i = mActIdx Then Return RawText(r, i)
                     Dim ne As NumberEditor = TryCast(tc.Editor, NumberEditor)
                     Dim d As Object = GetValue(r, i)
                     If d IsNot Nothing AndAlso ne IsNot Nothing AndAlso ne.DisplayFormat IsNot Nothing Then
                         Return ne.DisplayFormat.FormatValue(CDec(d))
                     End If
-                    Return TextAt(r, i)
+                    Return RawText(r, i)
                 Case CellKind.Label
                     If TypeOf v Is Decimal OrElse TypeOf v Is Double OrElse TypeOf v Is Single OrElse
                        TypeOf v Is Integer OrElse TypeOf v Is Long OrElse TypeOf v Is Short Then
                         Return Convert.ToDecimal(v).ToString("#,##0.##")
                     End If
-                    Return TextAt(r, i)
+                    Return RawText(r, i)
                 Case Else
-                    Return TextAt(r, i)
+                    Return RawText(r, i)
             End Select
         End Function
 
@@ -903,7 +908,7 @@ Namespace GrapeCity.Win.ElTabelle
                     NotifyClick()
                 Case Keys.Back
                     If CanType() Then
-                        Dim s As String = If(mReplace, "", TextAt(mActRow, mActIdx))
+                        Dim s As String = If(mReplace, "", RawText(mActRow, mActIdx))
                         If s.Length > 0 Then s = s.Substring(0, s.Length - 1)
                         TypeText(s)
                     End If
@@ -928,7 +933,7 @@ Namespace GrapeCity.Win.ElTabelle
             e.Handled = True
             If Not CanType() Then Return
             Dim c As Char = e.KeyChar
-            Dim s As String = If(mReplace, "", TextAt(mActRow, mActIdx)) & c
+            Dim s As String = If(mReplace, "", RawText(mActRow, mActIdx)) & c
             Dim ed As CellEditor = mTemplate.CellList(mActIdx).Editor
             If KindAt(mActIdx) = CellKind.Number Then
                 If Not ((c >= "0"c AndAlso c <= "9"c) OrElse c = "."c OrElse c = "-"c OrElse c = ","c) Then Return
@@ -951,7 +956,7 @@ Namespace GrapeCity.Win.ElTabelle
 
         Private Sub CycleItems(ByVal cb As ComboBoxEditor, ByVal delta As Integer)
             If cb.Items.Count = 0 Then Return
-            Dim k As Integer = cb.Items.IndexOf(TextAt(mActRow, mActIdx))
+            Dim k As Integer = cb.Items.IndexOf(RawText(mActRow, mActIdx))
             If k < 0 Then
                 k = If(delta > 0, 0, cb.Items.Count - 1)
             Else
