@@ -49,6 +49,20 @@ Public Class ChangeSlipTests
     End Sub
 
     <Fact>
+    Public Sub Change_WithAChangedKey_MovesTheSlip()
+        Dim frm As frmMT0239 = RegisterSlip()
+        Press(frm, Keys.F7)
+        LoadSlip(frm, "1001")
+        frm.txtDenp.Text = "2000"
+        Answer(DialogResult.Yes)
+        Press(frm, Keys.F12)
+        Assert.Contains("2000 を変更登録しました。", frm.CntFP.mcntFPstrMsg)
+        Assert.Equal(0L, DbScalar("select count(*) from HACYH where DENP = 1001"))
+        Assert.Equal(2L, DbScalar("select count(*) from HACYM where DENP = 2000"))
+        frm.Close()
+    End Sub
+
+    <Fact>
     Public Sub SlipSearch_PicksTheSlip_AndDeleteRemovesIt()
         Dim frm As frmMT0239 = RegisterSlip()
         Press(frm, Keys.F8)
