@@ -54,3 +54,66 @@ Friend Module DialogParts
     End Function
 
 End Module
+
+''' <summary>
+''' A list dialog of this folder: the list with 選択 and 戻る. Enter, a double-click or 選択 picks the
+''' current row; 戻る closes. The instance is reused, so each showing starts afresh (Prepare).
+''' </summary>
+Public MustInherit Class ListDialog
+    Inherits Form
+
+    Public WithEvents dgvList As DataGridView
+    Public WithEvents btnOK As Button
+    Public WithEvents btnBack As Button
+
+    Protected Sub New(ByVal title As String, ByVal width As Integer, ByVal height As Integer, ByVal captions() As String, ByVal widths() As Integer)
+        Text = title
+        StartPosition = FormStartPosition.CenterParent
+        MaximizeBox = False
+        MinimizeBox = False
+        KeyPreview = True
+        ClientSize = New Size(width, height)
+        dgvList = MakeList(captions, widths)
+        Dim pnl As New Panel
+        pnl.Dock = DockStyle.Bottom
+        pnl.Height = 48
+        btnOK = MakeButton("btnOK", "選択", width - 240, 8)
+        btnBack = MakeButton("btnBack", "戻る", width - 120, 8)
+        pnl.Controls.Add(btnOK)
+        pnl.Controls.Add(btnBack)
+        Controls.Add(dgvList)
+        Controls.Add(pnl)
+        CancelButton = btnBack
+    End Sub
+
+    ''' <summary>Clears the outputs and fills the list.</summary>
+    Protected MustOverride Sub Prepare()
+
+    ''' <summary>Takes the current row as the answer and closes.</summary>
+    Protected MustOverride Sub Pick()
+
+    Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
+        MyBase.OnVisibleChanged(e)
+        If Visible Then Prepare()
+    End Sub
+
+    Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
+        If keyData = Keys.Enter Then
+            Pick()
+            Return True
+        End If
+        Return MyBase.ProcessCmdKey(msg, keyData)
+    End Function
+
+    Private Sub dgvList_CellDoubleClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles dgvList.CellDoubleClick
+        If e.RowIndex >= 0 Then Pick()
+    End Sub
+
+    Private Sub btnOK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnOK.Click
+        Pick()
+    End Sub
+
+    Private Sub btnBack_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnBack.Click
+        Close()
+    End Sub
+End Class

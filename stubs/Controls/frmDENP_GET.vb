@@ -2,7 +2,7 @@
 Namespace frmDENP_GET
 
     Public Class mFrmDENP_GET
-        Inherits Form
+        Inherits ListDialog
 
         ' inputs
         Public mcnnMate As System.Data.OracleClient.OracleConnection
@@ -24,41 +24,16 @@ Namespace frmDENP_GET
         Public gintOut伝票番号 As Integer
         Public gintOut仕入先 As Integer
 
-        Public WithEvents dgvList As DataGridView
-        Public WithEvents btnOK As Button
-        Public WithEvents btnBack As Button
 
         Public Sub New()
-            Text = "伝票検索"
-            StartPosition = FormStartPosition.CenterParent
-            MaximizeBox = False
-            MinimizeBox = False
-            KeyPreview = True
-            ClientSize = New Size(640, 420)
-            dgvList = MakeList(New String() {"区分", "処理日付", "店舗", "仕入先", "伝票番号", "数量", "原価金額"},
-                               New Integer() {50, 100, 60, 80, 100, 90, 120})
+            MyBase.New("伝票検索", 640, 420, New String() {"区分", "処理日付", "店舗", "仕入先", "伝票番号", "数量", "原価金額"},
+                       New Integer() {50, 100, 60, 80, 100, 90, 120})
             For i As Integer = 5 To 6
                 dgvList.Columns(i).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             Next
-            Dim pnl As New Panel
-            pnl.Dock = DockStyle.Bottom
-            pnl.Height = 48
-            btnOK = MakeButton("btnOK", "選択", 400, 8)
-            btnBack = MakeButton("btnBack", "戻る", 520, 8)
-            pnl.Controls.Add(btnOK)
-            pnl.Controls.Add(btnBack)
-            Controls.Add(dgvList)
-            Controls.Add(pnl)
-            CancelButton = btnBack
         End Sub
 
-        ' each ShowDialog of the reused instance starts afresh
-        Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
-            MyBase.OnVisibleChanged(e)
-            If Visible Then Prepare()
-        End Sub
-
-        Private Sub Prepare()
+        Protected Overrides Sub Prepare()
             gblnOutFlag = False
             gintOut区分 = 0
             gintOut処理日付 = 0
@@ -91,28 +66,7 @@ Namespace frmDENP_GET
             Return CDec(v).ToString("#,##0.##")
         End Function
 
-        Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
-            If keyData = Keys.Enter Then
-                Pick()
-                Return True
-            End If
-            Return MyBase.ProcessCmdKey(msg, keyData)
-        End Function
-
-        Private Sub dgvList_CellDoubleClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles dgvList.CellDoubleClick
-            If e.RowIndex >= 0 Then Pick()
-        End Sub
-
-        Private Sub btnOK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnOK.Click
-            Pick()
-        End Sub
-
-        Private Sub btnBack_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnBack.Click
-            gblnOutFlag = False
-            Close()
-        End Sub
-
-        Private Sub Pick()
+        Protected Overrides Sub Pick()
             If dgvList.CurrentRow Is Nothing Then Return
             With dgvList.CurrentRow
                 gintOut区分 = CInt(.Cells(0).Value)

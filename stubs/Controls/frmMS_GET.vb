@@ -2,7 +2,7 @@
 Namespace frmMS_GET
 
     Public Class mFrmMS_GET
-        Inherits Form
+        Inherits ListDialog
 
         ' inputs
         Public mintInMaster As Integer
@@ -21,20 +21,11 @@ Namespace frmMS_GET
         Public mlngOutCD As Long
         Public mstrOutNM As String = ""
 
-        Public WithEvents dgvList As DataGridView
-        Public WithEvents btnOK As Button
-        Public WithEvents btnBack As Button
         Private ReadOnly lblCond1 As New Label
         Private ReadOnly lblCond2 As New Label
 
         Public Sub New()
-            Text = "マスタ検索"
-            StartPosition = FormStartPosition.CenterParent
-            MaximizeBox = False
-            MinimizeBox = False
-            KeyPreview = True
-            ClientSize = New Size(420, 440)
-            dgvList = MakeList(New String() {"コード", "名称"}, New Integer() {100, 280})
+            MyBase.New("マスタ検索", 420, 440, New String() {"コード", "名称"}, New Integer() {100, 280})
             Dim pnlTop As New Panel
             pnlTop.Dock = DockStyle.Top
             pnlTop.Height = 50
@@ -44,26 +35,10 @@ Namespace frmMS_GET
             lblCond2.Size = New Size(400, 20)
             pnlTop.Controls.Add(lblCond1)
             pnlTop.Controls.Add(lblCond2)
-            Dim pnl As New Panel
-            pnl.Dock = DockStyle.Bottom
-            pnl.Height = 48
-            btnOK = MakeButton("btnOK", "選択", 180, 8)
-            btnBack = MakeButton("btnBack", "戻る", 300, 8)
-            pnl.Controls.Add(btnOK)
-            pnl.Controls.Add(btnBack)
-            Controls.Add(dgvList)
             Controls.Add(pnlTop)
-            Controls.Add(pnl)
-            CancelButton = btnBack
         End Sub
 
-        ' each ShowDialog of the reused instance starts afresh
-        Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
-            MyBase.OnVisibleChanged(e)
-            If Visible Then Prepare()
-        End Sub
-
-        Private Sub Prepare()
+        Protected Overrides Sub Prepare()
             mblnOutFlag = False
             mlngOutCD = 0
             mstrOutNM = ""
@@ -112,28 +87,7 @@ Namespace frmMS_GET
             End Try
         End Sub
 
-        Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
-            If keyData = Keys.Enter Then
-                Pick()
-                Return True
-            End If
-            Return MyBase.ProcessCmdKey(msg, keyData)
-        End Function
-
-        Private Sub dgvList_CellDoubleClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles dgvList.CellDoubleClick
-            If e.RowIndex >= 0 Then Pick()
-        End Sub
-
-        Private Sub btnOK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnOK.Click
-            Pick()
-        End Sub
-
-        Private Sub btnBack_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnBack.Click
-            mblnOutFlag = False
-            Close()
-        End Sub
-
-        Private Sub Pick()
+        Protected Overrides Sub Pick()
             If dgvList.CurrentRow Is Nothing Then Return
             mlngOutCD = CLng(dgvList.CurrentRow.Cells(0).Value)
             mstrOutNM = CStr(dgvList.CurrentRow.Cells(1).Value)

@@ -2,7 +2,7 @@
 Namespace frmMT2_SYOHN_GET
 
     Public Class mFrmMT2_SYOHN_GET
-        Inherits Form
+        Inherits ListDialog
 
         ' inputs
         Public mintInKaisya As Integer
@@ -16,39 +16,14 @@ Namespace frmMT2_SYOHN_GET
         Public mlngOutCD As Long
         Public mlstOutCD As New List(Of Long)
 
-        Public WithEvents dgvList As DataGridView
-        Public WithEvents btnOK As Button
-        Public WithEvents btnBack As Button
 
         Public Sub New()
-            Text = "商品検索"
-            StartPosition = FormStartPosition.CenterParent
-            MaximizeBox = False
-            MinimizeBox = False
-            KeyPreview = True
-            ClientSize = New Size(720, 460)
-            dgvList = MakeList(New String() {"商品コード", "商品名", "品番", "カラー", "サイズ", "売単価"},
-                               New Integer() {120, 200, 100, 90, 70, 90})
+            MyBase.New("商品検索", 720, 460, New String() {"商品コード", "商品名", "品番", "カラー", "サイズ", "売単価"},
+                       New Integer() {120, 200, 100, 90, 70, 90})
             dgvList.Columns(5).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-            Dim pnl As New Panel
-            pnl.Dock = DockStyle.Bottom
-            pnl.Height = 48
-            btnOK = MakeButton("btnOK", "選択", 480, 8)
-            btnBack = MakeButton("btnBack", "戻る", 600, 8)
-            pnl.Controls.Add(btnOK)
-            pnl.Controls.Add(btnBack)
-            Controls.Add(dgvList)
-            Controls.Add(pnl)
-            CancelButton = btnBack
         End Sub
 
-        ' each ShowDialog of the reused instance starts afresh
-        Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
-            MyBase.OnVisibleChanged(e)
-            If Visible Then Prepare()
-        End Sub
-
-        Private Sub Prepare()
+        Protected Overrides Sub Prepare()
             mblnOutFlag = False
             mlngOutCD = 0
             mlstOutCD = New List(Of Long)
@@ -69,30 +44,8 @@ Namespace frmMT2_SYOHN_GET
             ActiveControl = dgvList
         End Sub
 
-        Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
-            If keyData = Keys.Enter Then
-                Pick()
-                Return True
-            End If
-            Return MyBase.ProcessCmdKey(msg, keyData)
-        End Function
-
-        Private Sub dgvList_CellDoubleClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles dgvList.CellDoubleClick
-            If e.RowIndex >= 0 Then Pick()
-        End Sub
-
-        Private Sub btnOK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnOK.Click
-            Pick()
-        End Sub
-
-        Private Sub btnBack_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnBack.Click
-            mblnOutFlag = False
-            mlstOutCD = New List(Of Long)
-            Close()
-        End Sub
-
         ''' <summary>The current row gives mlngOutCD; all selected rows (grid order) give mlstOutCD.</summary>
-        Private Sub Pick()
+        Protected Overrides Sub Pick()
             Dim rows As New List(Of Integer)
             For Each r As DataGridViewRow In dgvList.SelectedRows
                 rows.Add(r.Index)
