@@ -283,10 +283,9 @@ Partial Public Class frmMT0239
     ''' <summary>カレンダーを表示し、選択された日付を yyyy/MM/dd で日付ボックスへセットする</summary>
     Private Sub subShowCalendar(ByVal ctl As Object)
         Dim txtDate As NnsTextBox.NnsTextBox = DirectCast(ctl, NnsTextBox.NnsTextBox)
-        Dim dtmIn As Date
 
-        If Not Date.TryParse(txtDate.Text, dtmIn) Then dtmIn = Today
-        mFrmMCalender.mdtmInDate = dtmIn
+        '日付でない時は Date.MinValue になり、カレンダーは今日を表示する
+        Date.TryParse(txtDate.Text, mFrmMCalender.mdtmInDate)
         mFrmMCalender.ShowDialog()
         If mFrmMCalender.mblnOutFlag = True Then
             txtDate.Text = Format(mFrmMCalender.mdtmOutDate, "yyyy/MM/dd")

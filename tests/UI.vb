@@ -75,13 +75,6 @@ Public Module UI
         Pump(50)
     End Sub
 
-    ''' <summary>Types text into a box and presses Enter on it.</summary>
-    Public Sub TypeEnter(ByVal ctl As Control, ByVal strText As String)
-        ctl.Focus()
-        ctl.Text = strText
-        Press(ctl, Keys.Enter)
-    End Sub
-
     Public Sub CallProtected(ByVal obj As Object, ByVal strName As String, ByVal ParamArray args() As Object)
         Dim t As Type = obj.GetType()
         Dim mi As MethodInfo = Nothing
@@ -176,10 +169,6 @@ Public Module UI
                 Return cmd.ExecuteScalar()
             End Using
         End Using
-    End Function
-
-    Public Function GetField(ByVal obj As Object, ByVal strName As String) As Object
-        Return obj.GetType().GetField(strName, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(obj)
     End Function
 
 End Module
