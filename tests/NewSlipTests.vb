@@ -119,6 +119,23 @@ Public Class NewSlipTests
     End Sub
 
     <Fact>
+    Public Sub BrandPickedWithHome_IsKeptForTheHinbanThatFollows()
+        Dim frm As frmMT0239 = StartSlip()
+        Dim sheet As MultiRowSheet = frm.mrsMEISAI
+        Press(sheet, Keys.Enter)
+        Assert.Equal("MAKER", sheet.ActiveCellKey)
+        PickRow(0, "2")
+        Press(sheet, Keys.Home)
+        Assert.Equal("HINBAN", sheet.ActiveCellKey)
+        Cells(sheet, "SH-100")
+        Assert.Equal(2, gudtMeisai(1).intMAKER)
+        Assert.Equal("2", sheet(0, "MAKER").Text)
+        Assert.Equal("シャツ", sheet(0, "JAN_NM").Value)
+        Assert.Empty(Messages)
+        frm.Close()
+    End Sub
+
+    <Fact>
     Public Sub ProductSearch_MultiSelectOnLastRowAddsALineEach_CMButtonKeepsTwoComments()
         Dim frm As frmMT0239 = StartSlip()
         Dim sheet As MultiRowSheet = frm.mrsMEISAI

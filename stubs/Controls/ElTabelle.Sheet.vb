@@ -252,6 +252,7 @@ Namespace GrapeCity.Win.ElTabelle
         Private mActRow As Integer = -1
         Private mActIdx As Integer = -1
         Private mInLeave As Boolean
+        Private mInEnter As Boolean
         Private mReplace As Boolean
         Private mTyping As Boolean
         Private mEntryValue As Object
@@ -651,7 +652,7 @@ Namespace GrapeCity.Win.ElTabelle
                 If RowList.Count = 0 OrElse mTemplate Is Nothing Then Return
                 Dim i As Integer = mTemplate.IndexOfKey(value)
                 If i < 0 Then Return
-                SetActive(If(mActRow < 0, 0, mActRow), i)
+                MoveFromCode(New CellPos(If(mActRow < 0, 0, mActRow), i))
             End Set
         End Property
 
@@ -665,7 +666,7 @@ Namespace GrapeCity.Win.ElTabelle
                 If value Is Nothing OrElse value.MRow < 0 OrElse value.MRow >= RowList.Count Then Return
                 Dim tc As TemplateCell = mTemplate.CellAt(value.Column, value.Row)
                 If tc Is Nothing Then Return
-                SetActive(value.MRow, tc.Index)
+                MoveFromCode(New CellPos(value.MRow, tc.Index))
             End Set
         End Property
 
@@ -675,6 +676,18 @@ Namespace GrapeCity.Win.ElTabelle
                 Return New Cell(Me, mActRow, mActIdx)
             End Get
         End Property
+
+        ''' <summary>
+        ''' A move the program asks for: LeaveCell and EnterEdit as for a user's move. Within an EnterEdit
+        ''' handler (the cell was only entered, not edited) and onto the same cell it only moves.
+        ''' </summary>
+        Private Sub MoveFromCode(ByVal p As CellPos)
+            If mInEnter OrElse (p.Row = mActRow AndAlso p.Idx = mActIdx) Then
+                SetActive(p.Row, p.Idx)
+            Else
+                MoveActive(MoveStatus.KeyMove, Function(o) p)
+            End If
+        End Sub
 
         ''' <summary>Moves the active cell without raising events.</summary>
         Private Sub SetActive(ByVal r As Integer, ByVal i As Integer)
@@ -723,7 +736,12 @@ Namespace GrapeCity.Win.ElTabelle
                 If t.Row < 0 OrElse t.Row >= RowList.Count OrElse t.Idx >= CellCount Then Return False
             End If
             SetActive(t.Row, t.Idx)
-            RaiseEvent EnterEdit(Me, New MEnterEditEventArgs())
+            mInEnter = True
+            Try
+                RaiseEvent EnterEdit(Me, New MEnterEditEventArgs())
+            Finally
+                mInEnter = False
+            End Try
             Return True
         End Function
 
