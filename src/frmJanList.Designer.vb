@@ -68,7 +68,7 @@ Partial Class frmJanList
         DataGridViewCellStyle8.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
         Me.dgvJanList.RowHeadersDefaultCellStyle = DataGridViewCellStyle8
         Me.dgvJanList.RowHeadersVisible = False
-        Me.dgvJanList.RowTemplate.Height = 21
+        Me.dgvJanList.RowTemplate.Height = 24
         Me.dgvJanList.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
         Me.dgvJanList.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.dgvJanList.Size = New System.Drawing.Size(780, 424)

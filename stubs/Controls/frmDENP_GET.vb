@@ -44,8 +44,13 @@ Namespace frmDENP_GET
             ActiveControl = dgvList
             If mcnnMate Is Nothing Then Return
             Dim sql As String = "SELECT KUBN, S_DATE, TENPO, SIIRE, DENP, KOSU, DKEI FROM HACYH" &
-                " WHERE KAISYA = :KAISYA AND KUBN = :KUBN AND TENPO = :TENPO AND SIIRE = :SIIRE"
-            Dim args As New List(Of Object) From {"KAISYA", gintInIKaisya, "KUBN", gintIn区分, "TENPO", gintIn店舗, "SIIRE", gintIn仕入先}
+                " WHERE KAISYA = :KAISYA AND KUBN = :KUBN AND TENPO = :TENPO"
+            Dim args As New List(Of Object) From {"KAISYA", gintInIKaisya, "KUBN", gintIn区分, "TENPO", gintIn店舗}
+            ' 0 (supplier, date) is no condition
+            If gintIn仕入先 <> 0 Then
+                sql &= " AND SIIRE = :SIIRE"
+                args.AddRange(New Object() {"SIIRE", gintIn仕入先})
+            End If
             If gintIn処理日付 <> 0 Then
                 sql &= " AND S_DATE = :S_DATE"
                 args.AddRange(New Object() {"S_DATE", gintIn処理日付})

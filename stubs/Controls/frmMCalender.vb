@@ -24,9 +24,11 @@ Namespace frmMCalender
             KeyPreview = True
             calMonth.Location = New Point(12, 12)
             calMonth.MaxSelectionCount = 1
-            btnOK = MakeButton("btnOK", "OK", 12, 190)
-            btnBack = MakeButton("btnBack", "戻る", 130, 190)
-            ClientSize = New Size(260, 234)
+            ' Mono draws the day numbers at 12pt, not at the default size
+            calMonth.Font = New Font(calMonth.Font.FontFamily, 12.0!)
+            btnOK = MakeButton("btnOK", "OK", 12, calMonth.Bottom + 12)
+            btnBack = MakeButton("btnBack", "戻る", 130, calMonth.Bottom + 12)
+            ClientSize = New Size(Math.Max(260, calMonth.Right + 12), calMonth.Bottom + 56)
             Controls.AddRange(New Control() {calMonth, btnOK, btnBack})
             CancelButton = btnBack
         End Sub
