@@ -677,12 +677,9 @@ Namespace GrapeCity.Win.ElTabelle
             End Get
         End Property
 
-        ''' <summary>
-        ''' A move the program asks for: LeaveCell and EnterEdit as for a user's move. Within an EnterEdit
-        ''' handler (the cell was only entered, not edited) and onto the same cell it only moves.
-        ''' </summary>
+        ''' <summary>A move the program asks for: LeaveCell and EnterEdit as for a user's move; onto the same cell it only moves.</summary>
         Private Sub MoveFromCode(ByVal p As CellPos)
-            If mInEnter OrElse (p.Row = mActRow AndAlso p.Idx = mActIdx) Then
+            If p.Row = mActRow AndAlso p.Idx = mActIdx Then
                 SetActive(p.Row, p.Idx)
             Else
                 MoveActive(MoveStatus.KeyMove, Function(o) p)
@@ -711,14 +708,15 @@ Namespace GrapeCity.Win.ElTabelle
         End Sub
 
         ''' <summary>
-        ''' Raises LeaveCell for the active cell (unless inside a LeaveCell handler), then moves to the target
+        ''' Raises LeaveCell for the active cell (unless inside a LeaveCell handler, or an EnterEdit handler: that
+        ''' cell was only entered, not edited), then moves to the target
         ''' and raises EnterEdit. The target is found again after the handler, which may have changed the rows.
         ''' </summary>
         Private Function MoveActive(ByVal status As MoveStatus, ByVal find As Func(Of CellPos, CellPos)) As Boolean
             Dim o As New CellPos(mActRow, mActIdx)
             Dim t As CellPos = find(o)
             If t.Row < 0 OrElse (t.Row = o.Row AndAlso t.Idx = o.Idx) Then Return False
-            If mInLeave Then
+            If mInLeave OrElse mInEnter Then
                 SetActive(t.Row, t.Idx)
                 Return True
             End If
