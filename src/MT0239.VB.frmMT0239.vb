@@ -346,11 +346,12 @@ Partial Public Class frmMT0239
         Dim strFileName As String = gstrAPL_PATH & C_FILE_MyXML
 
         Dim mySerializer As New XmlSerializer(GetType(XmlData))
-        Dim sr As New IO.StreamReader(strFileName, System.Text.Encoding.Default)
+        Dim sr As IO.StreamReader = Nothing
 
         Try
-            ' Any exception while parsing the file, converting the field settings or applying them
-            ' to the screen ends up in the Catch below, which closes the program with End.
+            ' Any exception while opening or parsing the file, converting the field settings or
+            ' applying them to the screen ends up in the Catch below, which closes the program with End.
+            sr = New IO.StreamReader(strFileName, System.Text.Encoding.Default)
             mXml画面定義 = CType(mySerializer.Deserialize(sr), XmlData)
             sr.Close()
 
@@ -361,7 +362,7 @@ Partial Public Class frmMT0239
             Call sub画面項目セット処理()
         Catch ex As Exception
 
-            sr.Close()
+            If sr IsNot Nothing Then sr.Close()
 
             Dim strERR As String = "運用設定情報の取得エラー" & vbCrLf & "プログラムを終了します"
 
@@ -717,9 +718,9 @@ Partial Public Class frmMT0239
                         Else
                             mctrlKey(intI).Text = ""
                             lblTenpoNM.Text = ""
+                            mctrlKey(intI).Text = gintIni店舗.ToString
+                            lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni店舗)
                         End If
-                        mctrlKey(intI).Text = gintIni店舗.ToString
-                        lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni店舗)
                     Case 5
                         mctrlKey(intI).Text = gudt項目(intI).strNewSet
                         lblSiireNM.Text = ""

@@ -143,6 +143,7 @@ Public Class frmJanList
 
     Private Sub dgvJanList_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvJanList.CellDoubleClick
 
+        If e.RowIndex < 0 Then Exit Sub
         glngSelectedJan = Me.dgvJanList.CurrentRow.Cells("JAN").Value
 
         Close()

@@ -175,10 +175,10 @@ Partial Public Class frmMT0239
             Me.lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni処理店舗)
             Me.cboTenpo.Enabled = False
             Me.lblTenpoCD.Enabled = False
+        Else
+            Me.txtTenpo.Text = gintIni店舗.ToString
+            Me.lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni店舗)
         End If
-
-        Me.txtTenpo.Text = gintIni店舗.ToString
-        Me.lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni店舗)
 
         '数量小数桁対応
 

@@ -238,7 +238,6 @@ Partial Public Class frmMT0239
         ' same order as the table rows. The supplier and staff combos follow the same rule.
         txtTenpo.Text = gdtbTENPO.Rows(cboTenpo.SelectedIndex).Item("CD").ToString
         lblTenpoNM.Text = gdtbTENPO.Rows(cboTenpo.SelectedIndex).Item("NM").ToString
-        cboTenpo.Width -= lblTenpoNM.Width
         txtSiire.Focus()
     End Sub
 #End Region
@@ -274,7 +273,6 @@ Partial Public Class frmMT0239
     Private Sub cboTanto_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboTanto.SelectionChangeCommitted
         txtTanto.Text = gdtbTANTO.Rows(cboTanto.SelectedIndex).Item("CD").ToString
         lblTantoNM.Text = gdtbTANTO.Rows(cboTanto.SelectedIndex).Item("NM").ToString
-        cboTanto.Width -= lblTantoNM.Width
         txtBiko.Focus()
     End Sub
 #End Region
@@ -364,6 +362,7 @@ Partial Public Class frmMT0239
                         gudtMeisai(intRow + 1).intCM2 = fncCheck_CInt(objfrmCM.txtCM2.Text)
 
                     End If
+                    objfrmCM.Dispose()
                 End If
             Case GrapeCity.Win.ElTabelle.CellNotifyEvents.CheckBoxClick
                 '削除チェック
@@ -565,6 +564,7 @@ Partial Public Class frmMT0239
                     If 0 < frmJanList.glngSelectedJan Then
                         strJan = frmJanList.glngSelectedJan
                     End If
+                    frmJanList.Dispose()
                 End If
 
                 mstrNextFocus = "BUMON"

@@ -84,7 +84,7 @@ Partial Public Class frmMT0239
                 If .intTAXKUBN = 1 Then
                     mrsMEISAI(intMRow, "DKIN").Value = .decDKINS
                     mrsMEISAI(intMRow, "DKEI").Value = fncRound(.decDKINS * .decKOSU, 0, gint小数端数計算)
-                    If .decUKIN <> 0 Then
+                    If .decUKINS <> 0 Then
                         mrsMEISAI(intMRow, "KAKERITU").Value = .decDKINS * 100 / .decUKINS
                     End If
 
@@ -318,8 +318,8 @@ Partial Public Class frmMT0239
             .mudtSYOHN(intMArray).mintKAISYA = gintIni会社
             .mudtSYOHN(intMArray).mintTENPO = intTenpo
             .mudtSYOHN(intMArray).mlngCD = lngJAN
-            ' Checks apply only when the product is found. If the lookup fails, no message is
-            ' returned, and the row is still locked and an empty string is returned.
+            ' Checks apply only when the product is found. A code that is not in the product
+            ' master is refused like a deleted one.
             If .fnc商品_get() Then
                 '商品マスター存在チェック
                 If .mudtSYOHN(0).mintDELDATE <> 0 Then
@@ -378,6 +378,9 @@ Partial Public Class frmMT0239
                 ' the line gets the converted class.
                 .mudtSYOHN(0).mintSIRTAX = intWork_SIRTAX
                 Call subSet_MeisaiArray(intMRow, .mudtSYOHN(intMArray))
+            Else
+                strErr = gstrMsg商品未登録
+                Return strErr
             End If
         End With
 

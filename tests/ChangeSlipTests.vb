@@ -63,6 +63,23 @@ Public Class ChangeSlipTests
     End Sub
 
     <Fact>
+    Public Sub Change_LoadsATaxClass1LineWhoseTaxIncludedPriceIsZero()
+        Dim frm As frmMT0239 = NewSlipTests.StartSlip()
+        Dim sheet As MultiRowSheet = frm.mrsMEISAI
+        Answer()
+        NewSlipTests.Cells(sheet, Nothing, "1", "T-1", "20", Nothing, Nothing, Nothing, "0", "1", "1100", "5000", "0")
+        Answer(DialogResult.Yes)
+        Press(frm, Keys.F12)
+        Press(frm, Keys.F7)
+        LoadSlip(frm, "1001")
+        Assert.Equal(2, sheet.MaxMRows)
+        Assert.Equal(5000D, gudtMeisai(1).decUKIN)
+        Assert.Equal(0D, gudtMeisai(1).decUKINS)
+        Assert.StartsWith("計算上の税抜金額は", Messages(0))
+        frm.Close()
+    End Sub
+
+    <Fact>
     Public Sub SlipSearch_PicksTheSlip_AndDeleteRemovesIt()
         Dim frm As frmMT0239 = RegisterSlip()
         Press(frm, Keys.F8)

@@ -22,6 +22,18 @@ Public Class HeaderTests
         CallProtected(frm.cboSiire, "OnSelectionChangeCommitted", EventArgs.Empty)
         Assert.Equal("100", frm.txtSiire.Text)
         Assert.Equal("東京衣料", frm.lblSiireNM.Text)
+
+        ' a pick from an open list leaves the combo as wide as before
+        For Each cbo As ComboBox In {frm.cboTenpo, frm.cboTanto}
+            Dim intWidth As Integer = cbo.Width
+            CallProtected(cbo, "OnDropDown", EventArgs.Empty)
+            cbo.SelectedIndex = 1
+            CallProtected(cbo, "OnSelectionChangeCommitted", EventArgs.Empty)
+            CallProtected(cbo, "OnDropDownClosed", EventArgs.Empty)
+            Assert.Equal(intWidth, cbo.Width)
+        Next
+        Assert.Equal("2", frm.txtTenpo.Text)
+        Assert.Equal("佐藤花子", frm.lblTantoNM.Text)
         frm.Close()
     End Sub
 

@@ -169,9 +169,14 @@ Public Class NewSlipTests
     End Sub
 
     <Fact>
-    Public Sub UnregisteredBrand_DeletedProduct_AndF12WithNoLine_AreRefused()
+    Public Sub UnknownAndDeletedProduct_UnregisteredBrand_AndF12WithNoLine_AreRefused()
         Dim frm As frmMT0239 = StartSlip()
         Dim sheet As MultiRowSheet = frm.mrsMEISAI
+
+        Answer()
+        Cells(sheet, "4900000000009")
+        Assert.Equal("JAN", sheet.ActiveCellKey)
+        Assert.True(sheet(0, "MAKER").Enabled)
 
         Answer()
         Cells(sheet, "4904567890110")
@@ -185,7 +190,7 @@ Public Class NewSlipTests
         Answer()
         Answer()
         Press(frm, Keys.F12)
-        Assert.Equal(New String() {gstrMsg商品未登録, "このブランドコードは登録にありません。", "このブランドコードは登録にありません。", "データが完全に入力されていません。 処理を中止します。"}, Messages.ToArray())
+        Assert.Equal(New String() {gstrMsg商品未登録, gstrMsg商品未登録, "このブランドコードは登録にありません。", "このブランドコードは登録にありません。", "データが完全に入力されていません。 処理を中止します。"}, Messages.ToArray())
         frm.Close()
     End Sub
 

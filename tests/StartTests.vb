@@ -30,4 +30,13 @@ Public Class StartTests
         Assert.Contains("<XmlCSV_WRITE_PATHLast>/tmp/csv</XmlCSV_WRITE_PATHLast>", strIni)
     End Sub
 
+    <Fact>
+    Public Sub FixedProcessingStore_IsShownAndLocked()
+        Dim frm As frmMT0239 = StartForm(intProcTenpo:=2)
+        Assert.Equal("2", frm.txtTenpo.Text)
+        Assert.Equal("駅前店", frm.lblTenpoNM.Text)
+        Assert.False(frm.txtTenpo.Enabled)
+        frm.Close()
+    End Sub
+
 End Class

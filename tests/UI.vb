@@ -29,14 +29,15 @@ Public Module UI
 
     ''' <summary>Writes the terminal settings, restores the screen definition and opens frmMT0239.</summary>
     Public Function StartForm(Optional ByVal intChangePass As Integer = 0, Optional ByVal intDeletePass As Integer = 0,
-                              Optional ByVal lngStaff As Long = 1, Optional ByVal strDb As String = Nothing) As frmMT0239
+                              Optional ByVal lngStaff As Long = 1, Optional ByVal strDb As String = Nothing,
+                              Optional ByVal intProcTenpo As Integer = 99999) As frmMT0239
         If strDb Is Nothing Then
             Dim strDir As String = Path.Combine(Path.GetTempPath(), "mt0239_" & Guid.NewGuid().ToString("N"))
             Directory.CreateDirectory(strDir)
             strDb = Path.Combine(strDir, "MT0239.db")
         End If
         DbPath = strDb
-        WriteSettings(lngStaff, intChangePass, intDeletePass, strDb)
+        WriteSettings(lngStaff, intChangePass, intDeletePass, strDb, intProcTenpo)
         If mstrScreenXml Is Nothing Then mstrScreenXml = File.ReadAllText(ScreenXmlPath)
         File.WriteAllText(ScreenXmlPath, mstrScreenXml)
 
@@ -49,10 +50,11 @@ Public Module UI
         Return frm
     End Function
 
-    Public Sub WriteSettings(ByVal lngStaff As Long, ByVal intChangePass As Integer, ByVal intDeletePass As Integer, ByVal strDb As String)
+    Public Sub WriteSettings(ByVal lngStaff As Long, ByVal intChangePass As Integer, ByVal intDeletePass As Integer, ByVal strDb As String,
+                             Optional ByVal intProcTenpo As Integer = 99999)
         File.WriteAllText(IniPath,
             "<?xml version=""1.0"" encoding=""utf-8""?><XmlIni><Xml会社>1</Xml会社><Xml店舗>1</Xml店舗>" &
-            "<Xml処理店舗>99999</Xml処理店舗><Xml端末>7</Xml端末><Xml担当者>" & lngStaff & "</Xml担当者><Xml担当Level>9</Xml担当Level>" &
+            "<Xml処理店舗>" & intProcTenpo & "</Xml処理店舗><Xml端末>7</Xml端末><Xml担当者>" & lngStaff & "</Xml担当者><Xml担当Level>9</Xml担当Level>" &
             "<Xml伝票変更Pass>" & intChangePass & "</Xml伝票変更Pass><Xml伝票削除Pass>" & intDeletePass & "</Xml伝票削除Pass>" &
             "<Xml実行chk>1</Xml実行chk><XmlCSV_WRITE_PATHLast>/tmp/csv</XmlCSV_WRITE_PATHLast><XmlDB>" & strDb & "</XmlDB><XmlSYS_TYPE>0</XmlSYS_TYPE></XmlIni>")
     End Sub
