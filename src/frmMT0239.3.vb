@@ -410,7 +410,7 @@ Partial Public Class frmMT0239
                 End If
 
                 ' Because of OrElse, frmPass is read only when a password is configured, which is
-                ' the only case where it was created. The same applies to deletion at 428.
+                ' the only case where it was created. The same applies to deletion at 429.
                 If gintIni伝票変更Pass = 0 OrElse frmPass.DialogResult = Windows.Forms.DialogResult.Yes Then
                     genmMode = 処理Mode.変更                     '処理区分
                     Call sub処理区分画面設定(genmMode)          '処理区分画面設定
@@ -419,6 +419,7 @@ Partial Public Class frmMT0239
                     Call subFkey_Function()                     'ファンクションキーの使用
                     Call subSetFocus_KeyControl()               'キーコントロールにフォーカス
                 End If
+                If frmPass IsNot Nothing Then frmPass.Dispose()
 
             Case 8 '削除
                 'パスワードチェック
@@ -437,6 +438,7 @@ Partial Public Class frmMT0239
                     Call subFkey_Function()                     'ファンクションキーの使用
                     Call subSetFocus_KeyControl()               'キーコントロールにフォーカス
                 End If
+                If frmPass IsNot Nothing Then frmPass.Dispose()
 
             Case 9
 
@@ -499,6 +501,7 @@ Partial Public Class frmMT0239
                     sub画面項目セット処理()
                     Call sub画面初期化(True)
                 End If
+                frm設定.Dispose()
                 frm設定 = Nothing
                 CntFP.cntsubFP_Disp(1)
                 Call subSetFocus_KeyControl()
