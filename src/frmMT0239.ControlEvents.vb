@@ -341,7 +341,7 @@ Partial Public Class frmMT0239
 #End Region
 
 #Region "グリッド Control"
-    Private Sub mrsSITZM_CellNotify(ByVal sender As Object, ByVal e As GrapeCity.Win.ElTabelle.MCellNotifyEventArgs) _
+    Private Sub mrsMEISAI_CellNotify(ByVal sender As Object, ByVal e As GrapeCity.Win.ElTabelle.MCellNotifyEventArgs) _
                             Handles mrsMEISAI.CellNotify
         ' ActiveMRowIndex is zero-based while gudtMeisai is read at intRow + 1. Keep this one-row
         ' offset in every grid handler that touches the array.
@@ -378,7 +378,7 @@ Partial Public Class frmMT0239
         End Select
     End Sub
 
-    Private Sub mrsSITZM_EnterEdit(ByVal sender As Object, ByVal e As GrapeCity.Win.ElTabelle.MEnterEditEventArgs) Handles mrsMEISAI.EnterEdit
+    Private Sub mrsMEISAI_EnterEdit(ByVal sender As Object, ByVal e As GrapeCity.Win.ElTabelle.MEnterEditEventArgs) Handles mrsMEISAI.EnterEdit
         ' Cleared at each edit start, and set again only by the Validated handler after a failed
         ' check.
         mblnFlgMrsNG = False
@@ -445,7 +445,7 @@ Partial Public Class frmMT0239
         CntFP.cntsubFP_Disp(5)
     End Sub
 
-    Private Sub mrsSITZM_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles mrsMEISAI.KeyDown
+    Private Sub mrsMEISAI_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles mrsMEISAI.KeyDown
         Dim intRow As Integer = mrsMEISAI.ActiveMRowIndex
         If intRow < 0 Then Exit Sub  '先頭行で"Shift + Tab"ｷｰでのエラー回避***
         Select Case e.KeyCode
@@ -662,7 +662,7 @@ Partial Public Class frmMT0239
         Return rtn
     End Function
 
-    Private Sub mrsSITZM_LeaveCell(ByVal sender As Object, ByVal e As GrapeCity.Win.ElTabelle.MLeaveCellEventArgs) _
+    Private Sub mrsMEISAI_LeaveCell(ByVal sender As Object, ByVal e As GrapeCity.Win.ElTabelle.MLeaveCellEventArgs) _
                                                Handles mrsMEISAI.LeaveCell
         Dim intRow As Integer = mrsMEISAI.ActiveMRowIndex
         Dim blnMoveNow As Boolean = False
@@ -685,7 +685,7 @@ Partial Public Class frmMT0239
         End If
     End Sub
 
-    Private Sub mrsSITZM_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles mrsMEISAI.Validated
+    Private Sub mrsMEISAI_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles mrsMEISAI.Validated
         Dim blnMoveNow As Boolean = True
         Dim intRow As Integer = mrsMEISAI.ActiveMRowIndex
         If intRow < 0 Then Exit Sub
