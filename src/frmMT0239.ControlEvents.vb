@@ -541,38 +541,38 @@ Partial Public Class frmMT0239
                 End If
 
                 Dim strHINBAN As String = Trim(mrsMEISAI.ActiveCell.Text)
-                Dim lngMAKER As Integer = gudtMeisai(mrsMEISAI.ActiveMRowIndex + 1).intMAKER
+                Dim intMAKER As Integer = gudtMeisai(mrsMEISAI.ActiveMRowIndex + 1).intMAKER
                 Dim intActiveRow As Integer = mrsMEISAI.ActiveMRowIndex
                 Dim strSql As String    'SQL文
                 Dim dtb品番マスタ As New DataTable     '品番マスタのデータテーブル
-                Dim strJan As Long = 0
+                Dim lngJan As Long = 0
                 '-----[品番一覧検索]-----
 
-                strSql = MakeSQLJanList(strHINBAN, lngMAKER)
+                strSql = MakeSQLJanList(strHINBAN, intMAKER)
                 lngVal = gobjHACY.FncSQL_DataTable_EXEC(strSql, dtb品番マスタ)
 
                 ' lngVal is treated as the hit count. Exactly one row takes its JAN directly, and
-                ' more than one opens frmJanList. 0 or less leaves strJan at 0, so focus moves on
+                ' more than one opens frmJanList. 0 or less leaves lngJan at 0, so focus moves on
                 ' to BUMON with nothing filled.
                 If lngVal = 1 Then
-                    strJan = CLng(dtb品番マスタ.Rows(0)("JAN"))
+                    lngJan = CLng(dtb品番マスタ.Rows(0)("JAN"))
                 ElseIf 1 < lngVal Then
                     Dim frmJanList As New frmJanList(strHINBAN, dtb品番マスタ)
                     frmJanList.ShowDialog()
                     Me.Refresh()
 
                     If 0 < frmJanList.glngSelectedJan Then
-                        strJan = frmJanList.glngSelectedJan
+                        lngJan = frmJanList.glngSelectedJan
                     End If
                     frmJanList.Dispose()
                 End If
 
                 mstrNextFocus = "BUMON"
 
-                If 0 < strJan Then
-                    mrsMEISAI.Item(intActiveRow, "JAN").Value = strJan
+                If 0 < lngJan Then
+                    mrsMEISAI.Item(intActiveRow, "JAN").Value = lngJan
                     Dim strErrMSG As String
-                    strErrMSG = fncCell_JAN(intActiveRow, strJan)
+                    strErrMSG = fncCell_JAN(intActiveRow, lngJan)
                     ' A supplier mismatch returns -1 without a message from here. Other errors are
                     ' shown unless mblnChk_Cancel is set.
                     If strErrMSG = gstrMsg仕入先不一致 Then Return -1

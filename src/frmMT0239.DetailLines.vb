@@ -304,7 +304,7 @@ Partial Public Class frmMT0239
         Dim intTenpo As Integer
         Dim strErr As String = ""
 
-        Dim intChk_SIRTAX As Integer, intWork_SIRTAX As Integer
+        Dim intChk_SIIRE As Integer, intWork_SIRTAX As Integer
 
         intTenpo = fncCheck_CInt(txtTenpo.Text)
 
@@ -328,10 +328,10 @@ Partial Public Class frmMT0239
                 End If
                 '自動診断機能中(チェックしない時）
                 '入力した仕入先と、商品Ｍの仕入先が一致しているかチェック（一致していなければエラー）
-                intChk_SIRTAX = IIf(.mudtSYOHN(0).mintSIIRE <> fncCheck_CInt(txtSiire.Text) AndAlso mblnChk_Cancel = False, 1, 0)
+                intChk_SIIRE = IIf(.mudtSYOHN(0).mintSIIRE <> fncCheck_CInt(txtSiire.Text) AndAlso mblnChk_Cancel = False, 1, 0)
                 ' Asks about a supplier mismatch only when gblnDiffSiire is on and mblnChk_Cancel
                 ' is False.
-                If intChk_SIRTAX = 1 AndAlso gblnDiffSiire = True Then
+                If intChk_SIIRE = 1 AndAlso gblnDiffSiire = True Then
                     Dim i_retValue As Integer
                     ' Button2 (No) is the default, so pressing Enter rejects the product.
                     i_retValue = System.Windows.Forms.MessageBox.Show(gstrMsg仕入先不一致, "確認", System.Windows.Forms.MessageBoxButtons.YesNo, System.Windows.Forms.MessageBoxIcon.Question, System.Windows.Forms.MessageBoxDefaultButton.Button2)

@@ -7,13 +7,13 @@ Partial Public Class frmMT0239
     ''' rejected or would pass the row limit; lines already added stay.
     ''' </summary>
     Private Sub subAdd_MrsGrid(ByVal lstJan As List(Of Long))
-        Const cCOL担当者 = 6
+        Const cCOL数量 = 6
         Dim intR As Integer
-        Dim lngMaxRow As Integer
+        Dim intMaxRow As Integer
 
         ' Index of the blank entry row before anything is added, so focus returns to the first new
         ' line afterwards.
-        lngMaxRow = mrsMEISAI.MaxMRows - 1
+        intMaxRow = mrsMEISAI.MaxMRows - 1
         Dim strMsg As String = ""
         ' Grid row r maps to array index r + 1, and each added code grows MaxMRows by one, so this
         ' headroom keeps index intR + 1 in range for every code in the list.
@@ -57,7 +57,7 @@ Partial Public Class frmMT0239
         '空き行を追加
         mrsMEISAI.RowHeaders(mrsMEISAI.MaxMRows - 1, 0, 0).Caption = "*"
         ' Column 6 of the first added line, or of the blank row if nothing was added.
-        mrsMEISAI.ActivePosition = New MPosition(lngMaxRow, cCOL担当者, 0)
+        mrsMEISAI.ActivePosition = New MPosition(intMaxRow, cCOL数量, 0)
     End Sub
     Private Function ChangeKeyValue() As Boolean
         ' intKAISYA is not compared, so only these five fields count as a key change against the
