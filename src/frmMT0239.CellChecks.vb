@@ -142,7 +142,6 @@ Partial Public Class frmMT0239
                 If gblnColorNameType = True Then
                     gudtMeisai(intMRow + 1).strCOLONAME = Trim(mrsMEISAI.ActiveCell.Text)
                 Else
-                    Dim strNAME As String
                     intCOLORNO = Val(mrsMEISAI.ActiveCell.Text)
 
                     ' Val reads the leading number from displayed text such as "   3 : name",
@@ -158,7 +157,6 @@ Partial Public Class frmMT0239
                 If gblnSizeNameType = True Then
                     gudtMeisai(intMRow + 1).strSIZENAME = Trim(mrsMEISAI.ActiveCell.Text)
                 Else
-                    Dim strNAME As String
                     intSIZENO = Val(mrsMEISAI.ActiveCell.Text)
 
                     ' Zero clears the size without a lookup; any other number must be registered.
@@ -279,7 +277,6 @@ Partial Public Class frmMT0239
     Private Function fncCell_HINBAN(ByVal intMRow As Integer, ByVal strHINBAN As String) As Integer
         Dim intRtn As Integer
         Dim strIN As String
-        Dim intTAXKUBN As Integer
 
         strIN = ""
         ' Item numbers may not contain double-byte characters.
@@ -466,7 +463,6 @@ TheExit:
     Private Sub subCell_UKIN(ByVal intMRow As Integer, ByVal decUKINN As Decimal)
         Dim intDATE As Integer
         Dim decUKIN As Decimal
-        Dim decCheck As Decimal
         Dim strMSG As String
 
         intDATE = fncCheck_CInt(txtSDate.Text) '発注日付
@@ -506,7 +502,6 @@ TheExit:
     Private Sub subCell_UKINS(ByVal intMRow As Integer, ByVal decUKINN As Decimal)
         Dim intDATE As Integer
         Dim decUKINS As Decimal
-        Dim decCheck As Decimal
         Dim strMSG As String
 
         intDATE = fncCheck_CInt(txtSDate.Text) '発注日付

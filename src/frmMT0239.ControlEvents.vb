@@ -366,7 +366,7 @@ Partial Public Class frmMT0239
                 End If
             Case GrapeCity.Win.ElTabelle.CellNotifyEvents.CheckBoxClick
                 '削除チェック
-                If CInt(mrsMEISAI.Item(intRow, "chkDelete").Value) = CInt(0) Then
+                If CInt(mrsMEISAI.Item(intRow, "chkDelete").Value) = 0 Then
                     mrsMEISAI.Item(intRow, "chkDelete").Value = 1
                     gudtMeisai(intRow + 1).intchkDelete = 1
                 Else

@@ -116,7 +116,6 @@ Partial Public Class frmMT0239
         Dim decGoukei_DKEI As Decimal
         Dim decGoukei_UKEI As Decimal
         Dim i As Integer
-        Dim intMRow As Integer
         Dim intMArray As Integer
 
         decGoukei_KOSU = 0
@@ -126,8 +125,7 @@ Partial Public Class frmMT0239
         ' Stops at MaxMRows - 2 so the trailing empty entry row is left out. Array index is grid
         ' row + 1.
         For i = 0 To mrsMEISAI.MaxMRows - 2
-            intMRow = i + 1
-            intMArray = intMRow
+            intMArray = i + 1
             If gudtMeisai(intMArray).intchkDelete = 0 Then
                 decGoukei_KOSU = decGoukei_KOSU + gudtMeisai(intMArray).decKOSU
                 ' The cost comes from the grid cell, not the array. For tax class 1 that cell
@@ -229,9 +227,8 @@ Partial Public Class frmMT0239
             gudtMeisai(i).intHINBAN_Flag = 0            '---発注データの場合、更新しない（0）
         Next
 
-        ReDim gobjHACY.mudtM(gudtMeisai.Length)
         ' Arrays are reference types: after this line mudtM and gudtMeisai refer to the same
-        ' array, and the array created by ReDim is dropped.
+        ' array.
         gobjHACY.mudtM = gudtMeisai
 
         fncMake発注Data = intRtn

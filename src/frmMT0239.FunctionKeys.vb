@@ -271,9 +271,9 @@ Partial Public Class frmMT0239
                 If .txtDDate.Enabled = False Then .txtDDate.Enabled = True
                 If .txtDenp.Enabled = False Then .txtDenp.Enabled = True
 
-                Me.lblTenpoNM.BackColor = Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
-                Me.lblSiireNM.BackColor = Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
-                Me.lblTantoNM.BackColor = Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
+                Me.lblTenpoNM.BackColor = Color.FromArgb(192, 255, 255)
+                Me.lblSiireNM.BackColor = Color.FromArgb(192, 255, 255)
+                Me.lblTantoNM.BackColor = Color.FromArgb(192, 255, 255)
 
             End With
 

@@ -266,13 +266,13 @@ Partial Public Class frmMT0239
     Private Sub subSet_MrsPropaty()
         With mrsMEISAI
 
-            Dim colorPattern As Color() = New Color() {Color.White, Color.FromArgb(CType(&HC0, Byte), CType(&HFF, Byte), CType(&HFF, Byte))}
+            Dim colorPattern As Color() = New Color() {Color.White, Color.FromArgb(&HC0, &HFF, &HFF)}
             .AlternateMRowColor = True
             .MRowColorPattern = colorPattern
 
             'エンターの動作設定
             Dim actions(0) As GrapeCity.Win.ElTabelle.MKeyAction
-            actions(0) = CType(22, GrapeCity.Win.ElTabelle.MKeyAction)
+            actions(0) = GrapeCity.Win.ElTabelle.MKeyAction.NextCell
             .Shortcuts.Add(Keys.Enter, actions)
 
             'チェック中のキャンセル
@@ -283,7 +283,7 @@ Partial Public Class frmMT0239
 
             .KeepHighlighted = False
 
-            .EditType = CType(1, GrapeCity.Win.ElTabelle.EditType)
+            .EditType = GrapeCity.Win.ElTabelle.EditType.AddRow
             .HighlightEditText = True
             .ExitOnArrows = True
             .AllowUserToAddMRows = False
@@ -556,8 +556,8 @@ Partial Public Class frmMT0239
                     End If
 
                     mrsMEISAI.Focus()
-                    mrsMEISAI.KeyAction(CType(18, GrapeCity.Win.ElTabelle.MKeyAction))
-                    mrsMEISAI.KeyAction(CType(16, GrapeCity.Win.ElTabelle.MKeyAction))
+                    mrsMEISAI.KeyAction(GrapeCity.Win.ElTabelle.MKeyAction.First)
+                    mrsMEISAI.KeyAction(GrapeCity.Win.ElTabelle.MKeyAction.FirstCell)
 
                 Case 処理Mode.変更, 処理Mode.削除
                     ' An existing slip is loaded only into an empty grid. If the fetch fails,
