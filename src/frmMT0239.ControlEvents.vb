@@ -21,18 +21,17 @@ Partial Public Class frmMT0239
         Dim strledMsg As String = ""
         Dim i As Integer
         'ヘッダー項目の入力チェック
-        For i = 4 To 10
-            ' Slot 6 of mctrlKey is not checked. The slots used here are 4 store, 5 supplier, 7
-            ' staff, 8 processing date, 9 slip date and 10 slip number.
-            If i = 6 Then Continue For
+        For i = KeyCtrl.店舗 To KeyCtrl.伝票番号
+            ' 備考 is the one key field that is not checked.
+            If i = KeyCtrl.備考 Then Continue For
             If mctrlKey(i).Text = "" Then
                 Select Case i
-                    Case 4 : strledMsg = "店舗番号の入力がありません"
-                    Case 5 : strledMsg = "仕入先の入力がありません"
-                    Case 7 : strledMsg = "担当者の入力がありません"
-                    Case 8 : strledMsg = "処理日の入力がありません"
-                    Case 9 : strledMsg = "伝票日付の入力がありません"
-                    Case 10 : strledMsg = "伝票番号の入力がありません"
+                    Case KeyCtrl.店舗 : strledMsg = "店舗番号の入力がありません"
+                    Case KeyCtrl.仕入先 : strledMsg = "仕入先の入力がありません"
+                    Case KeyCtrl.担当者 : strledMsg = "担当者の入力がありません"
+                    Case KeyCtrl.処理日付 : strledMsg = "処理日の入力がありません"
+                    Case KeyCtrl.伝票日付 : strledMsg = "伝票日付の入力がありません"
+                    Case KeyCtrl.伝票番号 : strledMsg = "伝票番号の入力がありません"
                 End Select
                 ' Exit For leaves i on the first empty slot so the focus below lands on it. Only
                 ' one message is shown per check.
@@ -48,20 +47,20 @@ Partial Public Class frmMT0239
         'マスターに登録されているか確認
         If "未登録" = fncGetNM_MyTable(gdtbTENPO, CInt(txtTenpo.Text)) Then
             strledMsg = "店舗番号の登録がありません"
-            i = 4
+            i = KeyCtrl.店舗
         End If
         ' Each master check runs only while no earlier one failed, and sets i to the matching
         ' mctrlKey slot for the focus below.
         If strledMsg = "" Then
             If "未登録" = fncGetNM_MyTable(gdtbSIIRE, CInt(txtSiire.Text)) Then
                 strledMsg = "仕入先の登録がありません"
-                i = 5
+                i = KeyCtrl.仕入先
             End If
         End If
         If strledMsg = "" Then
             If "未登録" = fncGetNM_MyTable(gdtbTANTO, CInt(txtTanto.Text)) Then
                 strledMsg = "担当者番号の登録がありません"
-                i = 7
+                i = KeyCtrl.担当者
             End If
         End If
 
@@ -72,7 +71,7 @@ Partial Public Class frmMT0239
             Return False
         Else
             '伝票番号項目が０であればリターン(明細チェックしない)***
-            If CInt(mctrlKey(10).Text.Trim) = 0 Then
+            If CInt(mctrlKey(KeyCtrl.伝票番号).Text.Trim) = 0 Then
                 Return False
             End If
         End If

@@ -520,15 +520,15 @@ Partial Public Class frmMT0239
         sw = New StreamWriter(InStr, False, System.Text.Encoding.Default)         '書込みのはじまり
         xs = New XmlSerializer(GetType(XmlData))
         ' Items 2 to 10 of gudt項目 fill the header fields in a fixed order.
-        mXml画面定義.Xml区分 = fncMake1Line(gudt項目(2))
-        mXml画面定義.Xml委託仕入 = fncMake1Line(gudt項目(3))
-        mXml画面定義.Xml店舗 = fncMake1Line(gudt項目(4))
-        mXml画面定義.Xml仕入先 = fncMake1Line(gudt項目(5))
-        mXml画面定義.Xml備考 = fncMake1Line(gudt項目(6))
-        mXml画面定義.Xml担当者 = fncMake1Line(gudt項目(7))
-        mXml画面定義.Xml処理日付 = fncMake1Line(gudt項目(8))
-        mXml画面定義.Xml伝票日付 = fncMake1Line(gudt項目(9))
-        mXml画面定義.Xml伝票番号 = fncMake1Line(gudt項目(10))
+        mXml画面定義.Xml区分 = fncMake1Line(gudt項目(KeyCtrl.区分))
+        mXml画面定義.Xml委託仕入 = fncMake1Line(gudt項目(KeyCtrl.委託仕入))
+        mXml画面定義.Xml店舗 = fncMake1Line(gudt項目(KeyCtrl.店舗))
+        mXml画面定義.Xml仕入先 = fncMake1Line(gudt項目(KeyCtrl.仕入先))
+        mXml画面定義.Xml備考 = fncMake1Line(gudt項目(KeyCtrl.備考))
+        mXml画面定義.Xml担当者 = fncMake1Line(gudt項目(KeyCtrl.担当者))
+        mXml画面定義.Xml処理日付 = fncMake1Line(gudt項目(KeyCtrl.処理日付))
+        mXml画面定義.Xml伝票日付 = fncMake1Line(gudt項目(KeyCtrl.伝票日付))
+        mXml画面定義.Xml伝票番号 = fncMake1Line(gudt項目(KeyCtrl.伝票番号))
         xs.Serialize(sw, mXml画面定義)
         sw.Close()                                                 '書込み終わり
     End Sub

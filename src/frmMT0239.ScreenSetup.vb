@@ -157,15 +157,15 @@ Partial Public Class frmMT0239
 
             ' The mctrlKey indexes 2 to 10 match the gudt項目 indexes and the KeyCtrl tags.
             ' subInit_KeyControl and subSetFocus_KeyControl rely on this mapping.
-            mctrlKey(2) = .cboKUBUN
-            mctrlKey(3) = .chkItaku
-            mctrlKey(4) = .txtTenpo
-            mctrlKey(5) = .txtSiire
-            mctrlKey(6) = .txtBiko
-            mctrlKey(7) = .txtTanto
-            mctrlKey(8) = .txtSDate
-            mctrlKey(9) = .txtDDate
-            mctrlKey(10) = .txtDenp
+            mctrlKey(KeyCtrl.区分) = .cboKUBUN
+            mctrlKey(KeyCtrl.委託仕入) = .chkItaku
+            mctrlKey(KeyCtrl.店舗) = .txtTenpo
+            mctrlKey(KeyCtrl.仕入先) = .txtSiire
+            mctrlKey(KeyCtrl.備考) = .txtBiko
+            mctrlKey(KeyCtrl.担当者) = .txtTanto
+            mctrlKey(KeyCtrl.処理日付) = .txtSDate
+            mctrlKey(KeyCtrl.伝票日付) = .txtDDate
+            mctrlKey(KeyCtrl.伝票番号) = .txtDenp
         End With
 
     End Sub
@@ -385,31 +385,31 @@ Partial Public Class frmMT0239
 
         ' The split is on commas, so a field name cannot contain a comma.
         strData = Split(mXml画面定義.Xml区分, ",")
-        Call sub各項目定義変換処理(strData, 2)
+        Call sub各項目定義変換処理(strData, KeyCtrl.区分)
 
         strData = Split(mXml画面定義.Xml委託仕入, ",")
-        Call sub各項目定義変換処理(strData, 3)
+        Call sub各項目定義変換処理(strData, KeyCtrl.委託仕入)
 
         strData = Split(mXml画面定義.Xml店舗, ",")
-        Call sub各項目定義変換処理(strData, 4)
+        Call sub各項目定義変換処理(strData, KeyCtrl.店舗)
 
         strData = Split(mXml画面定義.Xml仕入先, ",")
-        Call sub各項目定義変換処理(strData, 5)
+        Call sub各項目定義変換処理(strData, KeyCtrl.仕入先)
 
         strData = Split(mXml画面定義.Xml備考, ",")
-        Call sub各項目定義変換処理(strData, 6)
+        Call sub各項目定義変換処理(strData, KeyCtrl.備考)
 
         strData = Split(mXml画面定義.Xml担当者, ",")
-        Call sub各項目定義変換処理(strData, 7)
+        Call sub各項目定義変換処理(strData, KeyCtrl.担当者)
 
         strData = Split(mXml画面定義.Xml処理日付, ",")
-        Call sub各項目定義変換処理(strData, 8)
+        Call sub各項目定義変換処理(strData, KeyCtrl.処理日付)
 
         strData = Split(mXml画面定義.Xml伝票日付, ",")
-        Call sub各項目定義変換処理(strData, 9)
+        Call sub各項目定義変換処理(strData, KeyCtrl.伝票日付)
 
         strData = Split(mXml画面定義.Xml伝票番号, ",")
-        Call sub各項目定義変換処理(strData, 10)
+        Call sub各項目定義変換処理(strData, KeyCtrl.伝票番号)
 
     End Sub
 
@@ -437,15 +437,15 @@ Partial Public Class frmMT0239
     '画面に項目定義をセット
     Private Sub sub画面項目セット処理()
         With Me
-            subSet画面項目属性(2, .lbl区分, .cboKUBUN)
-            subSet画面項目属性(3, Nothing, .chkItaku)
-            subSet画面項目属性(4, .lblTenpoCD, .txtTenpo, .lblTenpoNM)
-            subSet画面項目属性(5, .lblSiireCD, .txtSiire, .lblSiireNM)
-            subSet画面項目属性(6, .lblBiko, .txtBiko)
-            subSet画面項目属性(7, .lblTantoCD, .txtTanto, .lblTantoNM)
-            subSet画面項目属性(8, .lblSDate, .txtSDate)
-            subSet画面項目属性(9, .lblDDate, .txtDDate)
-            subSet画面項目属性(10, .lblDenp, .txtDenp)
+            subSet画面項目属性(KeyCtrl.区分, .lbl区分, .cboKUBUN)
+            subSet画面項目属性(KeyCtrl.委託仕入, Nothing, .chkItaku)
+            subSet画面項目属性(KeyCtrl.店舗, .lblTenpoCD, .txtTenpo, .lblTenpoNM)
+            subSet画面項目属性(KeyCtrl.仕入先, .lblSiireCD, .txtSiire, .lblSiireNM)
+            subSet画面項目属性(KeyCtrl.備考, .lblBiko, .txtBiko)
+            subSet画面項目属性(KeyCtrl.担当者, .lblTantoCD, .txtTanto, .lblTantoNM)
+            subSet画面項目属性(KeyCtrl.処理日付, .lblSDate, .txtSDate)
+            subSet画面項目属性(KeyCtrl.伝票日付, .lblDDate, .txtDDate)
+            subSet画面項目属性(KeyCtrl.伝票番号, .lblDenp, .txtDenp)
         End With
 
     End Sub
@@ -469,7 +469,7 @@ Partial Public Class frmMT0239
                 NnsTxt.TabStop = .intTabStop
                 If lblコメント IsNot Nothing Then lblコメント.Visible = True
                 ' The supplier field also shows the tax label beside it.
-                If intI = 5 Then lblSOUGAKU.Visible = True
+                If intI = KeyCtrl.仕入先 Then lblSOUGAKU.Visible = True
             End If
         End With
     End Sub
@@ -697,7 +697,7 @@ Partial Public Class frmMT0239
     End Function
 
     Private Sub subInit_KeyControl(ByVal bln初期化 As Boolean)
-        For intI As Integer = 2 To 10
+        For intI As Integer = KeyCtrl.区分 To KeyCtrl.伝票番号
             ' A field is reset only when its init setting is positive, or when bln初期化 forces all
             ' fields. mblnChk_Cancel is raised before each change so the change does not trigger a
             ' code check.
@@ -705,13 +705,13 @@ Partial Public Class frmMT0239
                 mblnChk_Cancel = True
 
                 Select Case intI
-                    Case 2
+                    Case KeyCtrl.区分
                         ' strNewSet must be a valid list index here, and a value CBool accepts for
                         ' the check box. Otherwise CInt or CBool throws.
                         cboKUBUN.SelectedIndex = CInt(gudt項目(intI).strNewSet)
-                    Case 3
+                    Case KeyCtrl.委託仕入
                         chkItaku.Checked = CBool(gudt項目(intI).strNewSet)
-                    Case 4
+                    Case KeyCtrl.店舗
                         If gintIni処理店舗 <> 99999 Then
                             mctrlKey(intI).Text = gintIni処理店舗.ToString
                             lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni処理店舗)
@@ -721,14 +721,14 @@ Partial Public Class frmMT0239
                             mctrlKey(intI).Text = gintIni店舗.ToString
                             lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni店舗)
                         End If
-                    Case 5
+                    Case KeyCtrl.仕入先
                         mctrlKey(intI).Text = gudt項目(intI).strNewSet
                         lblSiireNM.Text = ""
                         lblSOUGAKU.Text = ""
-                    Case 7
+                    Case KeyCtrl.担当者
                         mctrlKey(intI).Text = glngIni担当者.ToString
                         lblTantoNM.Text = fncGetNM_MyTable(gdtbTANTO, glngIni担当者)
-                    Case 8, 9
+                    Case KeyCtrl.処理日付, KeyCtrl.伝票日付
                         ' For date fields, a default that converts to 0 leaves the box blank. Any
                         ' other default fills in today's date as yyyy/MM/dd.
                         If fncCheck_CInt(gudt項目(intI).strNewSet) = 0 Then
@@ -751,20 +751,20 @@ Partial Public Class frmMT0239
     ''' </summary>
     Private Sub subSetFocus_KeyControl()
         mblnChk_Cancel = True
-        For intI As Integer = 2 To 10
+        For intI As Integer = KeyCtrl.区分 To KeyCtrl.伝票番号
             If 0 < gudt項目(intI).intFocus Then
 
                 If mctrlKey(intI).Enabled Then
                     mctrlKey(intI).Focus()
                 Else
-                    mctrlKey(5).Focus()
+                    mctrlKey(KeyCtrl.仕入先).Focus()
                 End If
 
                 mblnChk_Cancel = False
                 Exit Sub
             End If
         Next
-        mctrlKey(2).Focus()
+        mctrlKey(KeyCtrl.区分).Focus()
         mblnChk_Cancel = False
 
     End Sub
