@@ -185,7 +185,7 @@ Partial Public Class frmMT0239
         If gbln数量小数桁 Or gblnJanEnable Then
 
             ' The editor and cell changes are made on the template, which is then assigned back to
-            ' mrsMEISAI at 219.
+            ' mrsMEISAI below.
             tmpltMRS = mrsMEISAI.Template
 
             numEDT = New NumberEditor
@@ -239,7 +239,7 @@ Partial Public Class frmMT0239
     Private Sub sub画面初期化(ByVal blnKeyInit As Boolean)
 
         ' While this flag is True, subTANTO_Get skips the staff lookup. It is cleared again at
-        ' 322.
+        ' the end of this method.
         mblnChk_Cancel = True
         subInit_KeyControl(blnKeyInit)
 
@@ -410,7 +410,7 @@ Partial Public Class frmMT0239
                 End If
 
                 ' Because of OrElse, frmPass is read only when a password is configured, which is
-                ' the only case where it was created. The same applies to deletion at 429.
+                ' the only case where it was created. The same applies to the delete case below.
                 If gintIni伝票変更Pass = 0 OrElse frmPass.DialogResult = Windows.Forms.DialogResult.Yes Then
                     genmMode = 処理Mode.変更                     '処理区分
                     Call sub処理区分画面設定(genmMode)          '処理区分画面設定
@@ -550,7 +550,6 @@ Partial Public Class frmMT0239
                 lbl処理区分.ForeColor = gcolF新規
                 lbl処理区分.Text = gstr新規処理
 
-                ' In delete mode the sheet allows only row deletion, with no adding or editing.
                 mrsMEISAI.EditType = GrapeCity.Win.ElTabelle.EditType.AddRow
             Case 処理Mode.変更
                 Me.BackColor = gcolB変更
@@ -571,6 +570,7 @@ Partial Public Class frmMT0239
                 lbl処理区分.ForeColor = gcolF削除
                 lbl処理区分.Text = gstr削除処理
 
+                ' In delete mode the sheet allows only row deletion, with no adding or editing.
                 mrsMEISAI.EditType = GrapeCity.Win.ElTabelle.EditType.DeleteOnly
         End Select
 
@@ -688,8 +688,8 @@ Partial Public Class frmMT0239
 
         Dim strMsg As String = ""
         Dim strProsessMsg As String = ""
-        ' This flag blocks a second F12 while this run is in progress. The caller clears it at 467
-        ' on every return path.
+        ' This flag blocks a second F12 while this run is in progress. The F12 handler clears it
+        ' after this function returns, whatever the result.
         mblnDoubleAction = True
 
         'データエラーのチェック
@@ -819,7 +819,7 @@ Partial Public Class frmMT0239
                         '旧伝票の削除内でもSEQナンバーが振り直されているので
                         '新キー取得前に削除実行
                         Call gobjCommDB.pfcGetHacyuSEQ_888()
-                        ' The sequence number taken here is handed to the insert at 795, so the
+                        ' The sequence number taken here is handed to the insert below, so the
                         ' new slip uses the number fetched before the delete ran.
                         intSEQ_TRAN = gobjCommDB.mintHacyuSEQ_888
 
