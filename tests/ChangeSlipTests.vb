@@ -1,6 +1,6 @@
 Imports GrapeCity.Win.ElTabelle
 
-''' <summary>Issue "Change, delete, search and cancel a slip".</summary>
+''' <summary>Changing, deleting, searching and cancelling a slip.</summary>
 Public Class ChangeSlipTests
 
     ''' <summary>Registers slip 1001 of supplier 100: line 1 product 4901234567894 × 2, line 2 shirt 4902345678905 × 1.</summary>

@@ -1,4 +1,4 @@
-''' <summary>Issue "Header entry": the jobs of the key area.</summary>
+''' <summary>Header entry: the jobs of the key area.</summary>
 Public Class HeaderTests
 
     <Fact>

@@ -1,6 +1,6 @@
 Imports GrapeCity.Win.ElTabelle
 
-''' <summary>Issue "New slip": detail lines, lookups, totals and F12 registration.</summary>
+''' <summary>A new slip: detail lines, lookups, totals and F12 registration.</summary>
 Public Class NewSlipTests
 
     ''' <summary>Types into the active cell key by key, then presses Enter; Nothing only presses Enter.</summary>

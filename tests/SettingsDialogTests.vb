@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>Issue "Screen settings dialog frmMT0239_設定".</summary>
+''' <summary>The screen settings dialog frmMT0239_設定.</summary>
 Public Class SettingsDialogTests
 
     <Fact>

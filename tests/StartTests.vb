@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>Issue "Build, start, README and CI": the start and the exit.</summary>
+''' <summary>The start and the exit.</summary>
 Public Class StartTests
 
     <Fact>
