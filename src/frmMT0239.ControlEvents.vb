@@ -237,7 +237,6 @@ Partial Public Class frmMT0239
         ' same order as the table rows. The supplier and staff combos follow the same rule.
         txtTenpo.Text = gdtbTENPO.Rows(cboTenpo.SelectedIndex).Item("CD").ToString
         lblTenpoNM.Text = gdtbTENPO.Rows(cboTenpo.SelectedIndex).Item("NM").ToString
-        txtSiire.Focus()
     End Sub
 #End Region
 
@@ -272,7 +271,6 @@ Partial Public Class frmMT0239
     Private Sub cboTanto_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboTanto.SelectionChangeCommitted
         txtTanto.Text = gdtbTANTO.Rows(cboTanto.SelectedIndex).Item("CD").ToString
         lblTantoNM.Text = gdtbTANTO.Rows(cboTanto.SelectedIndex).Item("NM").ToString
-        txtBiko.Focus()
     End Sub
 #End Region
 

@@ -23,17 +23,37 @@ Public Class HeaderTests
         Assert.Equal("100", frm.txtSiire.Text)
         Assert.Equal("東京衣料", frm.lblSiireNM.Text)
 
-        ' a pick from an open list leaves the combo as wide as before
-        For Each cbo As ComboBox In {frm.cboTenpo, frm.cboTanto}
+        ' the list opens widened; a click on an item (as Mono's own list takes it) and a close
+        ' without a pick each give the combo its own width back, never less (at 0 its ▼ is gone)
+        ' and the focus moves on to the next field
+        Dim ctlNext() As Control = {frm.txtSiire, frm.txtTanto, frm.txtBiko}
+        For intCbo As Integer = 0 To 2
+            Dim cbo As ComboBox = {frm.cboTenpo, frm.cboSiire, frm.cboTanto}(intCbo)
             Dim intWidth As Integer = cbo.Width
-            CallProtected(cbo, "OnDropDown", EventArgs.Empty)
-            cbo.SelectedIndex = 1
-            CallProtected(cbo, "OnSelectionChangeCommitted", EventArgs.Empty)
-            CallProtected(cbo, "OnDropDownClosed", EventArgs.Empty)
-            Assert.Equal(intWidth, cbo.Width)
+            Dim intNarrowest As Integer = intWidth
+            AddHandler cbo.SizeChanged, Sub() intNarrowest = Math.Min(intNarrowest, cbo.Width)
+            For intItem As Integer = 1 To 3
+                cbo.Focus()
+                cbo.DroppedDown = True
+                Pump(50)
+                Assert.True(cbo.Width > intWidth)
+                If intItem < 3 Then
+                    Dim lst As Object = GetType(ComboBox).GetField("listbox_ctrl", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(cbo)
+                    Dim e As New MouseEventArgs(MouseButtons.Left, 1, 5, cbo.ItemHeight * intItem + 3, 0)
+                    CallProtected(lst, "OnMouseDown", e)
+                    CallProtected(lst, "OnMouseUp", e)
+                Else
+                    cbo.DroppedDown = False
+                End If
+                Pump(50)
+                Assert.Equal(intWidth, cbo.Width)
+                Assert.True(ctlNext(intCbo).Focused)
+            Next
+            Assert.Equal(intWidth, intNarrowest)
         Next
-        Assert.Equal("2", frm.txtTenpo.Text)
-        Assert.Equal("佐藤花子", frm.lblTantoNM.Text)
+        Assert.Equal("3", frm.txtTenpo.Text)
+        Assert.Equal("委託商会", frm.lblSiireNM.Text)
+        Assert.Equal("鈴木一郎", frm.lblTantoNM.Text)
         frm.Close()
     End Sub
 
